@@ -224,6 +224,7 @@ Public Class Form1
                 IcdQuery = "INSERT INTO   tblDiagnosis (Id,Icd,Status,Brief,Narrative, ReplicationModified) VALUES ('M25.549','M25.549','Active','Pain in joints of unspecified hand','Pain in joints of unspecified hand','2016-10-01 00:00:00')"
                 Dim cmd25 As New OleDbCommand(IcdQuery, oledbConn)
                 cmd25.CommandType = CommandType.Text
+                cmd25.ExecuteScalar()
                 IcdQuery = ""
                 cmd25.Dispose()
                 ' In M26.60x through M26.63x the last digit gives the side: 1 is right, 2 is left,
@@ -496,7 +497,7 @@ Public Class Form1
             ' message shows the driver's error text. Rows inserted before the failure remain in
             ' the table.
             Cursor.Current = Cursors.Default
-            MessageBox.Show("Failure: {0}" & Environment.NewLine & ex.Message, "Insert Data in Access", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Failure:" & Environment.NewLine & ex.Message, "Insert Data in Access", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
     End Sub
 
