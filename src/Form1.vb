@@ -18,12 +18,12 @@ Public Class Form1
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim IcdQuery As String
+        ' Starting from an empty connection means oledbConn is never Nothing, even when the
+        ' registry branch below is skipped, and the Finally can always close it.
+        Dim oledbConn As OleDbConnection = New OleDbConnection()
         Try
             Cursor.Current = Cursors.WaitCursor
             Dim cmd As OleDbCommand = New OleDbCommand()
-            ' Starting from an empty connection means oledbConn is never Nothing, even when the
-            ' registry branch below is skipped.
-            Dim oledbConn As OleDbConnection = New OleDbConnection()
             Dim fullpath As String
             Dim command As OleDbCommand
             ' This is the key that VB's SaveSetting and GetSetting use, with app name cpo.ini and
@@ -498,6 +498,8 @@ Public Class Form1
             ' the table.
             Cursor.Current = Cursors.Default
             MessageBox.Show("Failure:" & Environment.NewLine & ex.Message, "Insert Data in Access", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Finally
+            oledbConn.Close()
         End Try
     End Sub
 

@@ -29,6 +29,11 @@ Namespace Global.System.Data.OleDb
             Sqlite = New SqliteConnection(builder.ToString())
             Sqlite.Open()
         End Sub
+
+        ' Releases the file; a connection that was never opened has nothing to close.
+        Public Sub Close()
+            If Sqlite IsNot Nothing Then Sqlite.Close()
+        End Sub
     End Class
 
     Public Class OleDbCommand
@@ -69,19 +74,25 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Public Function ExecuteScalar() As Object
-            Return OnOpenConnection().ExecuteScalar()
+            Return OnOpenConnection(Function(command) command.ExecuteScalar())
         End Function
 
         Public Function ExecuteNonQuery() As Integer
-            Return OnOpenConnection().ExecuteNonQuery()
+            Return OnOpenConnection(Function(command) command.ExecuteNonQuery())
         End Function
 
-        Private Function OnOpenConnection() As SqliteCommand
+        ' Runs the command, then lets go of its prepared statement, so that Close releases the file
+        ' as Jet's does even when the command itself is never disposed.
+        Private Function OnOpenConnection(Of T)(ByVal execute As Func(Of SqliteCommand, T)) As T
             If Connection Is Nothing OrElse Connection.Sqlite Is Nothing Then
                 Throw New InvalidOperationException("The command needs an open connection; this one was never opened.")
             End If
             sqlite.Connection = Connection.Sqlite
-            Return sqlite
+            Try
+                Return execute(sqlite)
+            Finally
+                sqlite.Connection = Nothing
+            End Try
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
