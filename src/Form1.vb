@@ -23,9 +23,7 @@ Public Class Form1
         Dim oledbConn As OleDbConnection = New OleDbConnection()
         Try
             Cursor.Current = Cursors.WaitCursor
-            Dim cmd As OleDbCommand = New OleDbCommand()
             Dim fullpath As String
-            Dim command As OleDbCommand
             ' This is the key that VB's SaveSetting and GetSetting use, with app name cpo.ini and
             ' section OptionsDataFile. It lives under HKEY_CURRENT_USER, so the database location
             ' is per user and can differ between users on the same machine. The single-argument
@@ -48,7 +46,6 @@ Public Class Form1
                     ' machine.
                     oledbConn = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & fullpath & ";" & "Persist Security Info=False;")
                     oledbConn.Open()
-                    command = New OleDbCommand
                 End If
             End Using
 
